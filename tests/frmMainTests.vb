@@ -76,16 +76,17 @@ Public Class frmMainTests
         Next
         If Not p.WaitForExit(20000) Then
             p.Kill()
-            Assert.Fail("the program did not end")
+            Assert.Fail("the program did not end; it printed:" & vbLf & output.Result)
         End If
 
         ' ENTER: System.Windows.Forms.Clipboard:SetText (string)([STRING:0x...:TEXT]) then LEAVE.
+        Const Enter As String = "Clipboard:SetText (string)([STRING:"
         Dim text As String = output.Result
-        Dim start As Integer = text.IndexOf("Clipboard:SetText (string)([STRING:")
+        Dim start As Integer = text.IndexOf(Enter)
         If start < 0 Then
             Return Nothing
         End If
-        start = text.IndexOf(":", start + 35) + 1
+        start = text.IndexOf(":", start + Enter.Length) + 1
         Dim leave As Integer = text.IndexOf("LEAVE: System.Windows.Forms.Clipboard:SetText")
         Return text.Substring(start, text.LastIndexOf("])", leave) - start)
     End Function
