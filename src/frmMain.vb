@@ -365,15 +365,15 @@ Public Class frmMain
                         inbr = New System.IO.BinaryReader(infs)
                         ' At most 100004 bytes are read for detection. A 2,000-byte file is read
                         ' whole, while a 5 MB file contributes only its first 100004 bytes.
-                        Dim syyyyFileLength As Integer = 100004
-                        If syyyyFileLength > infs.Length Then
-                            syyyyFileLength = infs.Length
+                        Dim ReadLength As Integer = 100004
+                        If ReadLength > infs.Length Then
+                            ReadLength = infs.Length
                         End If
                         ' A zero-length file gives a bound of -1, which makes an empty array.
-                        Dim syyyyInfoFileBin(syyyyFileLength - 1) As Byte
-                        syyyyInfoFileBin = inbr.ReadBytes(syyyyInfoFileBin.Length)
+                        Dim FileBin(ReadLength - 1) As Byte
+                        FileBin = inbr.ReadBytes(FileBin.Length)
 
-                        CodeName = c.GetCodeName(syyyyInfoFileBin, True)
+                        CodeName = c.GetCodeName(FileBin, True)
 
                         If Not inbr Is Nothing Then
                             inbr.Close()
@@ -497,16 +497,16 @@ Public Class frmMain
                         FileName = AppDomain.CurrentDomain.BaseDirectory
                         infs = System.IO.File.Open(Args2(i), IO.FileMode.Open, IO.FileAccess.Read)
                         inbr = New System.IO.BinaryReader(infs)
-                        Dim syyyyFileLength As Integer = 100004
-                        If syyyyFileLength > infs.Length Then
-                            syyyyFileLength = infs.Length
+                        Dim ReadLength As Integer = 100004
+                        If ReadLength > infs.Length Then
+                            ReadLength = infs.Length
                         End If
-                        Dim syyyyInfoFileBin(syyyyFileLength - 1) As Byte
-                        syyyyInfoFileBin = inbr.ReadBytes(syyyyInfoFileBin.Length)
+                        Dim FileBin(ReadLength - 1) As Byte
+                        FileBin = inbr.ReadBytes(FileBin.Length)
 
                         ' If the file cannot be opened or read, CodeName stays "" and the line
                         ' ends with an empty field.
-                        CodeName = c.GetCodeName(syyyyInfoFileBin, True)
+                        CodeName = c.GetCodeName(FileBin, True)
                     Catch ex As System.Exception
                         'サイズだけならエラっても無視
                     Finally
