@@ -369,9 +369,8 @@ Public Class frmMain
                         If ReadLength > infs.Length Then
                             ReadLength = infs.Length
                         End If
-                        ' A zero-length file gives a bound of -1, which makes an empty array.
-                        Dim FileBin(ReadLength - 1) As Byte
-                        FileBin = inbr.ReadBytes(FileBin.Length)
+                        Dim FileBin() As Byte
+                        FileBin = inbr.ReadBytes(ReadLength)
 
                         CodeName = c.GetCodeName(FileBin, True)
 
@@ -501,8 +500,8 @@ Public Class frmMain
                         If ReadLength > infs.Length Then
                             ReadLength = infs.Length
                         End If
-                        Dim FileBin(ReadLength - 1) As Byte
-                        FileBin = inbr.ReadBytes(FileBin.Length)
+                        Dim FileBin() As Byte
+                        FileBin = inbr.ReadBytes(ReadLength)
 
                         ' If the file cannot be opened or read, CodeName stays "" and the line
                         ' ends with an empty field.
