@@ -359,8 +359,6 @@ Public Class frmMain
                     Dim inbr As System.IO.BinaryReader = Nothing
                     Dim sr As System.IO.StreamReader = Nothing
                     Try
-                        Dim FileName As String
-                        FileName = AppDomain.CurrentDomain.BaseDirectory
                         infs = System.IO.File.Open(Args2(i), IO.FileMode.Open, IO.FileAccess.Read)
                         inbr = New System.IO.BinaryReader(infs)
                         ' At most 100004 bytes are read for detection. A 2,000-byte file is read
@@ -492,8 +490,6 @@ Public Class frmMain
                     Dim infs As System.IO.Stream = Nothing
                     Dim inbr As System.IO.BinaryReader = Nothing
                     Try
-                        Dim FileName As String
-                        FileName = AppDomain.CurrentDomain.BaseDirectory
                         infs = System.IO.File.Open(Args2(i), IO.FileMode.Open, IO.FileAccess.Read)
                         inbr = New System.IO.BinaryReader(infs)
                         Dim ReadLength As Integer = 100004
