@@ -378,7 +378,7 @@ Public Class frmMain
                         End If
                         If Not infs Is Nothing Then
                             infs.Close()
-                            inbr = Nothing
+                            infs = Nothing
                         End If
 
                         ' A name not listed here leaves sr as Nothing, and the line count stays
