@@ -18,7 +18,7 @@ Public Class frmMain
     ''' <summary>
     ''' 起動時初期化
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = ProgTitle
         ' The form is borderless and sized to zero, so only the popup menu is visible.
         Me.Width = 0
